@@ -25,8 +25,8 @@ Public Class frmMain
 
     Dim isDraging As Boolean
     Dim currentX, currentY As Long
-    Private WithEvents dragTimer As System.Windows.Forms.Timer
-    Public frmFormat As frmFormat
+    Private WithEvents dragTimer As New System.Windows.Forms.Timer
+    Public frmFormat As New frmFormat
     Public notes As Collection
     Public memoboards As Collection
     Private Shared bEstaGuardando As Boolean = False
@@ -230,6 +230,129 @@ Public Class frmMain
                          ex.Message & Environment.NewLine & _
                          ex.StackTrace, ex.Source)
 
+        End Try
+
+    End Sub
+
+    Private Sub cargarDatosGenerales()
+
+        Dim objDS As New DataSet
+        Dim objDR As DataRow
+
+        strWriteLog = "0"
+        xmlName = "MemoFix"
+        xmlVersion = "Version"
+        strNombreProducto = Application.ProductName
+        iWebServiceTimeOut = 2
+        iHorasProxUpdate = 24
+        ContactsFileName = "Contacts.xml"
+        CountriesFileName = "Countries.xml"
+        notes = New Collection
+        memoboards = New Collection
+
+        Try
+
+            If System.IO.File.Exists(Application.StartupPath & "\" & xmlName & ".xml") Then
+                objDS.ReadXml(Application.StartupPath & "\" & xmlName & ".xml")
+            End If
+
+            If Not objDS.Tables("General") Is Nothing Then
+                For Each objDR In objDS.Tables("General").Rows
+                    strCulture = LeerCampo(objDR, "Cultura")
+                    strProxy = LeerCampo(objDR, "Proxy")
+                    strProxyUsr = LeerCampo(objDR, "ProxyUsr")
+                    strProxyPass = LeerCampo(objDR, "ProxyPass")
+                    strDominio = LeerCampo(objDR, "Dominio")
+                    dLastUpdaterDateTime = New Date(CLng("0" & LeerCampo(objDR, "LastUpdater")))
+                    dLastIamAlive = New Date(CLng("0" & LeerCampo(objDR, "LastIamAlive")))
+                    strWriteLog = LeerCampo(objDR, "WriteLog")
+                    If strWriteLog = "" Then strWriteLog = "0"
+                    Me.TopMost = (LeerCampo(objDR, "DispenserOnTop") <> "False")
+                    strPerfilFirstName = LeerCampo(objDR, "FirstName")
+                    strPerfilLastName = LeerCampo(objDR, "LastName")
+                    strPerfilEmail = LeerCampo(objDR, "Email")
+                    strPerfilCountry = LeerCampo(objDR, "Country")
+                    strPerfilAge = LeerCampo(objDR, "Age")
+                    strPerfilGender = LeerCampo(objDR, "Gender")
+                Next
+            End If
+
+            If Not objDS.Tables("Campana") Is Nothing Then
+                For Each objDR In objDS.Tables("Campana").Rows
+                    strCampanaId = LeerCampo(objDR, "Id")
+                    strCampanaColor = LeerCampo(objDR, "Color")
+                    strCampanaSponsoredMessage = LeerCampo(objDR, "SponsoredMessage")
+                Next
+            End If
+
+            ' cargar version actual
+            objDS = New DataSet
+            If System.IO.File.Exists(Application.StartupPath & "\" & xmlVersion & ".xml") Then
+                objDS.ReadXml(Application.StartupPath & "\" & xmlVersion & ".xml")
+            End If
+            If Not objDS.Tables("General") Is Nothing Then
+                For Each objDR In objDS.Tables("General").Rows
+                    strVersion = LeerCampo(objDR, "Version")
+                Next
+            End If
+
+        Catch ex As Exception
+            WriteLog("Error en Metodo frmMain.cargarDatosGenerales(): " & Environment.NewLine & _
+                     ex.Message & Environment.NewLine & _
+                     ex.StackTrace, ex.Source)
+        End Try
+
+    End Sub
+
+    'Un valor que falta en el archivo se lee como ""
+    Private Function LeerCampo(ByVal objDR As DataRow, ByVal Campo As String) As String
+        Try
+            Return objDR(Campo).ToString()
+        Catch
+            Return ""
+        End Try
+    End Function
+
+    Private Sub cargarNotasGuardadas()
+
+        Dim objDS As New DataSet
+        Dim xmlFile As String = Application.StartupPath & "\" & xmlName & ".xml"
+
+        Try
+
+            If System.IO.File.Exists(xmlFile) Then objDS.ReadXml(xmlFile)
+            If objDS.Tables("Notes") Is Nothing Then Exit Sub
+
+            For Each objDR As DataRow In objDS.Tables("Notes").Rows
+                Dim oNote As New frmNote
+                notes.Add(oNote)
+                oNote.noteIndex = notes.Count
+                oNote.frmMain = Me
+                oNote.Path = objDR("FileName").ToString()
+                oNote.BackColor = Color.FromArgb(CInt(objDR("bgColor")))
+                oNote.txtNote.BackColor = oNote.BackColor
+                oNote.Alarm = CShort(objDR("Alarm"))
+                oNote.dtAlarmDate = New Date(CLng(objDR("AlarmTime")))
+                oNote.Repeat = CInt(objDR("Repeat"))
+                oNote.StartPosition = FormStartPosition.Manual
+                oNote.Top = CInt(objDR("Top"))
+                oNote.Left = CInt(objDR("Left"))
+                oNote.Width = CInt(objDR("Width"))
+                oNote.Height = CInt(objDR("Height"))
+                If CInt(objDR("Memo")) <> -1 Then
+                    oNote.memoIndex = CInt(objDR("Memo"))
+                    oNote.MdiParent = CType(memoboards(oNote.memoIndex), frmMemoboard)
+                End If
+                oNote.TopMost = CBool(objDR("OnTop"))
+                oNote.txtNote.ReadOnly = CBool(objDR("ReadOnly"))
+                oNote.Show()
+                If CBool(objDR("IsMinimized")) Then oNote.EjecutarMaximizarMinimizar(True)
+            Next
+
+        Catch ex As Exception
+            WriteLog("Error en cargarNotasGuardadas(): " & Environment.NewLine & _
+                     ex.Message & Environment.NewLine & _
+                     ex.StackTrace, ex.Source)
         End Try
 
     End Sub
@@ -1573,6 +1696,11 @@ Public Class frmMain
                 Next
 
                 filename = Application.StartupPath & "\" & xmlName & ".xml"
+
+                'Se conservan los colores personalizados que guarda frmFormat
+                Dim objDSAnterior As New DataSet
+                If System.IO.File.Exists(filename) Then objDSAnterior.ReadXml(filename)
+                If objDSAnterior.Tables("CustomColors") IsNot Nothing Then objDS.Tables.Add(objDSAnterior.Tables("CustomColors").Copy())
 
                 If objDS.Tables.Count > 0 AndAlso objDS.Tables(0).Rows.Count > 0 Then
 

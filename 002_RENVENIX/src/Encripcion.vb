@@ -1,0 +1,3 @@
+'frmMain.VerificarRegistry crea esta clase y no llama a ninguno de sus miembros: no descifra nada.
+Public Class Encripcion
+End Class
