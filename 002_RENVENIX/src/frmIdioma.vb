@@ -16,11 +16,12 @@ Public Class frmIdioma
     Private Sub fillCboIdioma()
         Me.cboIdioma.Items.Insert(0, "English")
         Me.cboIdioma.Items.Insert(1, "Español")
+        Me.cboIdioma.Items.Insert(2, "Português")
         Me.cboIdioma.SelectedIndex = 0
     End Sub
 
     Private Sub btnCargar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCargar.Click
-        ' Indexes follow the insert order in fillCboIdioma: 0 English, 1 Spanish.
+        ' Indexes follow the insert order in fillCboIdioma: 0 English, 1 Spanish, 2 Portuguese.
         Select Case cboIdioma.SelectedIndex
             Case 0 : frmMain.Culture = "en"
             Case 1 : frmMain.Culture = "es-AR"
