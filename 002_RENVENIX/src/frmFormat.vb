@@ -55,7 +55,7 @@ Public Class frmFormat
 
 
         'Seleccionando Arial
-        If Me.cmbFont.FindString("Arial")<> 0 Then
+        If Me.cmbFont.FindString("Arial")<> -1 Then
           
                 ' FindString matches by case-insensitive prefix, so the first family whose name
                 ' starts with Arial is picked. Setting SelectedIndex also raises
