@@ -252,9 +252,8 @@ Public Class frmMain
 
         Try
 
-            If System.IO.File.Exists(Application.StartupPath & "\" & xmlName & ".xml") Then
-                objDS.ReadXml(Application.StartupPath & "\" & xmlName & ".xml")
-            End If
+            Dim strXML As String = Application.StartupPath & "\" & xmlName & ".xml"
+            If System.IO.File.Exists(strXML) Then objDS.ReadXml(strXML)
 
             If Not objDS.Tables("General") Is Nothing Then
                 For Each objDR In objDS.Tables("General").Rows
@@ -287,9 +286,8 @@ Public Class frmMain
 
             ' cargar version actual
             objDS = New DataSet
-            If System.IO.File.Exists(Application.StartupPath & "\" & xmlVersion & ".xml") Then
-                objDS.ReadXml(Application.StartupPath & "\" & xmlVersion & ".xml")
-            End If
+            Dim strXMLVersion As String = Application.StartupPath & "\" & xmlVersion & ".xml"
+            If System.IO.File.Exists(strXMLVersion) Then objDS.ReadXml(strXMLVersion)
             If Not objDS.Tables("General") Is Nothing Then
                 For Each objDR In objDS.Tables("General").Rows
                     strVersion = LeerCampo(objDR, "Version")
