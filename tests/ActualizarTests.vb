@@ -82,6 +82,9 @@ Public Class ActualizarTests
         File.WriteAllText(config, File.ReadAllText(config).Replace(":8642/", ":" & puerto & "/"))
         File.WriteAllText(Path.Combine(app, "Version.xml"), "<NewDataSet><General><Version>" & version & "</Version></General></NewDataSet>")
         File.WriteAllText(Path.Combine(app, "MemoFix.xml"), "<NewDataSet><General><WriteLog>GJR</WriteLog></General></NewDataSet>")
+        'En lugar del programa de notas, un script que anota con que argumentos se lo arranco
+        File.WriteAllText(Path.Combine(app, "MEMO-Fix Digital.exe"), "#!/bin/sh" & vbLf & "echo ""$@"" > iniciado.txt" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(app, "MEMO-Fix Digital.exe") & """").WaitForExit()
         Return app
     End Function
 
@@ -90,6 +93,17 @@ Public Class ActualizarTests
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         Assert.True(Process.Start(psi).WaitForExit(120000))
     End Sub
+
+    Private Shared Function Iniciado(ByVal app As String) As String
+        Dim archivo As String = Path.Combine(app, "iniciado.txt")
+        For i As Integer = 1 To 50
+            If File.Exists(archivo) AndAlso File.ReadAllText(archivo) <> "" Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Dim texto As String = File.ReadAllText(archivo).Trim()
+        File.Delete(archivo)
+        Return texto
+    End Function
 
     Private Shared Function VersionDe(ByVal app As String) As String
         Dim ds As New DataSet
@@ -116,18 +130,33 @@ Public Class ActualizarTests
         Assert.Equal("contenido de sub/datos.txt", File.ReadAllText(Path.Combine(app, "sub", "datos.txt")))
         Assert.Equal("1.1.0", VersionDe(app))
         Assert.False(Directory.Exists(Path.Combine(app, "tmp")))
+        Assert.Equal("-version 1.1.0", Iniciado(app))
 
         File.Delete(Path.Combine(app, "leeme.txt"))
         Ejecutar(app)
         Assert.False(File.Exists(Path.Combine(app, "leeme.txt")))
         Assert.Equal("1.1.0", VersionDe(app))
+        Assert.Equal("-version 1.1.0", Iniciado(app))
     End Sub
 
-    <Fact> Public Sub U2_SinServicioNoCambiaNadaYQuedaEnElLog()
+    <Fact> Public Sub U2_SinServicioOFueraDeTmpNoCambiaNadaYQuedaEnElLog()
         Dim app As String = Updater("1.0.0", "1")
         Ejecutar(app)
         Assert.Equal("1.0.0", VersionDe(app))
         Assert.Contains("Form1.Actualizar()", File.ReadAllText(Path.Combine(app, "log", "logapp_updater_" & Now.ToString("ddMMyyyy") & ".log")))
+        Assert.Equal("-version 1.0.0", Iniciado(app))
+
+        IniciarServicio()
+        EnUI(Sub() Reiniciar())
+        'Un nombre con "..\", que Mono no crea bajo MONO_IOMAP: lo crea touch
+        Directory.CreateDirectory(Path.Combine(Datos, "releases", "1.1.0"))
+        Process.Start("touch", """" & Path.Combine(Datos, "releases", "1.1.0") & "/..\fuera.zip""").WaitForExit()
+        app = Updater("1.0.0")
+        Ejecutar(app)
+        Assert.False(File.Exists(Path.Combine(app, "fuera.zip")))
+        Assert.Equal("1.0.0", VersionDe(app))
+        Assert.Contains("fuera del directorio temporal", File.ReadAllText(Path.Combine(app, "log", "logapp_updater_" & Now.ToString("ddMMyyyy") & ".log")))
+        Assert.Equal("-version 1.0.0", Iniciado(app))
     End Sub
 
 End Class

@@ -47,13 +47,12 @@ Public Class Form1
     End Sub
 
     Private Sub DownloadFile(ByVal localFile As String, ByVal downloadUrl As String)
+        Dim basePath As String = System.IO.Path.GetFullPath(CStr(strTmpPath))
+        localFile = System.IO.Path.GetFullPath(localFile)
+        If Not localFile.StartsWith(basePath, System.StringComparison.OrdinalIgnoreCase) OrElse localFile.Length = basePath.Length Then
+            Throw New System.IO.IOException("UPDATER: Archivo fuera del directorio temporal en Form1.DownloadFile(): " & localFile)
+        End If
         Try
-            Dim basePath As String = System.IO.Path.GetFullPath(CStr(strTmpPath))
-            localFile = System.IO.Path.GetFullPath(localFile)
-            If Not localFile.StartsWith(basePath, System.StringComparison.OrdinalIgnoreCase) OrElse localFile.Length = basePath.Length Then
-                WriteLog("UPDATER: Archivo fuera del directorio temporal en Form1.DownloadFile(): " & localFile, "Form1.DownloadFile")
-                Exit Sub
-            End If
             Dim lreq As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(downloadUrl)
             lreq.Method = "GET"
             Dim lresp As System.Net.HttpWebResponse = lreq.GetResponse
