@@ -139,7 +139,7 @@ Public Class ActualizarTests
         Assert.Equal("-version 1.1.0", Iniciado(app))
     End Sub
 
-    <Fact> Public Sub U2_SinServicioOFueraDeTmpNoCambiaNadaYQuedaEnElLog()
+    <Fact> Public Sub U2_SinServicioFueraDeTmpOConProxyNoCambiaNadaYQuedaEnElLog()
         Dim app As String = Updater("1.0.0", "1")
         Ejecutar(app)
         Assert.Equal("1.0.0", VersionDe(app))
@@ -157,6 +157,15 @@ Public Class ActualizarTests
         Assert.Equal("1.0.0", VersionDe(app))
         Assert.Contains("fuera del directorio temporal", File.ReadAllText(Path.Combine(app, "log", "logapp_updater_" & Now.ToString("ddMMyyyy") & ".log")))
         Assert.Equal("-version 1.0.0", Iniciado(app))
+
+        'El proxy de MemoFix.xml, que rechaza la conexion, se usa para un servicio que no es local
+        app = Updater("1.0.0")
+        File.WriteAllText(Path.Combine(app, "MemoFix.xml"), "<NewDataSet><General><WriteLog>GJR</WriteLog><Proxy>http://127.0.0.1:9</Proxy></General></NewDataSet>")
+        Dim config As String = Path.Combine(app, "MEMO-Fix Digital Updater.exe.config")
+        File.WriteAllText(config, File.ReadAllText(config).Replace("localhost", "memofix.test"))
+        Ejecutar(app)
+        Assert.Equal("1.0.0", VersionDe(app))
+        Assert.Contains("ConnectFailure", File.ReadAllText(Path.Combine(app, "log", "logapp_updater_" & Now.ToString("ddMMyyyy") & ".log")))
     End Sub
 
 End Class
