@@ -146,9 +146,7 @@ Module ServiceStub
         For Each nodo As XmlNode In llamada.ChildNodes
             linea &= vbTab & nodo.LocalName & "=" & nodo.InnerText.Replace(vbCr, "").Replace(vbLf, "\n")
         Next
-        SyncLock NS
-            File.AppendAllText(Path.Combine(Datos, "record.txt"), linea & Environment.NewLine)
-        End SyncLock
+        File.AppendAllText(Path.Combine(Datos, "record.txt"), linea & Environment.NewLine)
         Return True
     End Function
 
