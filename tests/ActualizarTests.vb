@@ -105,6 +105,10 @@ Public Class ActualizarTests
         Return texto
     End Function
 
+    Private Shared Function LogDe(ByVal app As String) As String
+        Return File.ReadAllText(Path.Combine(app, "log", "logapp_updater_" & Now.ToString("ddMMyyyy") & ".log"))
+    End Function
+
     Private Shared Function VersionDe(ByVal app As String) As String
         Dim ds As New DataSet
         ds.ReadXml(Path.Combine(app, "Version.xml"))
@@ -143,7 +147,7 @@ Public Class ActualizarTests
         Dim app As String = Updater("1.0.0", "1")
         Ejecutar(app)
         Assert.Equal("1.0.0", VersionDe(app))
-        Assert.Contains("Form1.Actualizar()", File.ReadAllText(Path.Combine(app, "log", "logapp_updater_" & Now.ToString("ddMMyyyy") & ".log")))
+        Assert.Contains("Form1.Actualizar()", LogDe(app))
         Assert.Equal("-version 1.0.0", Iniciado(app))
 
         IniciarServicio()
@@ -155,7 +159,7 @@ Public Class ActualizarTests
         Ejecutar(app)
         Assert.False(File.Exists(Path.Combine(app, "fuera.zip")))
         Assert.Equal("1.0.0", VersionDe(app))
-        Assert.Contains("fuera del directorio temporal", File.ReadAllText(Path.Combine(app, "log", "logapp_updater_" & Now.ToString("ddMMyyyy") & ".log")))
+        Assert.Contains("fuera del directorio temporal", LogDe(app))
         Assert.Equal("-version 1.0.0", Iniciado(app))
 
         'El proxy de MemoFix.xml, que rechaza la conexion, se usa para un servicio que no es local
@@ -165,7 +169,7 @@ Public Class ActualizarTests
         File.WriteAllText(config, File.ReadAllText(config).Replace("localhost", "memofix.test"))
         Ejecutar(app)
         Assert.Equal("1.0.0", VersionDe(app))
-        Assert.Contains("ConnectFailure", File.ReadAllText(Path.Combine(app, "log", "logapp_updater_" & Now.ToString("ddMMyyyy") & ".log")))
+        Assert.Contains("ConnectFailure", LogDe(app))
     End Sub
 
 End Class
