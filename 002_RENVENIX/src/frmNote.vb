@@ -1126,7 +1126,7 @@ Public Class frmNote
     ''' linesPrinted carries over between PrintPage calls, and each entry advances startY by 15. For
     ''' example, with margin top 100 and bottom 1000, 60 entries fill a page before HasMorePages is
     ''' set. PaperSize is reported in portrait orientation, so its width and height are swapped for
-    ''' landscape.
+    ''' landscape. Each entry is drawn at the startY it has reached.
     ''' </summary>
     Private Sub OnPrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Try
@@ -1150,6 +1150,7 @@ Public Class frmNote
                                               borderWidth, borderHeight)
 
             Do While (linesPrinted < lines.Length)
+                rectangleF1.Y = startY
                 e.Graphics.DrawString(lines(linesPrinted), txtNote.Font, myBrush, rectangleF1)
                 linesPrinted += 1
                 startY += 15
