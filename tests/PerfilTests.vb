@@ -3,6 +3,9 @@ Public Class PerfilTests
 
     <Fact> Public Sub R11_ElPerfilSeGuardaYVuelve()
         EnUI(Sub()
+                 'Sin MemoFix.xml (primer inicio) el pais queda "" y frmMain_Load pide el perfil
+                 Reiniciar()
+                 Assert.Equal("", CType(Arrancar(), RENVENIX.frmMain).strPerfilCountry)
                  Dim f As RENVENIX.frmMain = NotasTests.ArrancarConNotas()
                  Dim perfil As New RENVENIX.frmPerfilUsuario With {.frmMain = f}
                  perfil.Show()

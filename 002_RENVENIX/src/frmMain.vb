@@ -240,6 +240,7 @@ Public Class frmMain
         Dim objDR As DataRow
 
         strWriteLog = "0"
+        strPerfilFirstName = "" : strPerfilLastName = "" : strPerfilEmail = "" : strPerfilCountry = "" : strPerfilAge = "" : strPerfilGender = ""
         xmlName = "MemoFix"
         xmlVersion = "Version"
         strNombreProducto = Application.ProductName
