@@ -34,6 +34,7 @@ Public Class NotasTests
                  Assert.True(n3.IsMinimized)
                  Assert.Equal(70, n3.Height)
                  Assert.Equal(1S, n3.iAlarm)
+                 Assert.Equal(CType(n3.imgIcons1.Images(6), Bitmap).GetPixel(8, 8), CType(n3.btnOptions.Image, Bitmap).GetPixel(8, 8))
                  Assert.Equal(3, n3.Repeat)
                  Assert.Equal("7", f.strCampanaId)
                  Assert.Equal("yo@correo.com", f.strPerfilEmail)

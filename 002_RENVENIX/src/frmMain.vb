@@ -333,6 +333,7 @@ Public Class frmMain
                 oNote.Alarm = CShort(objDR("Alarm"))
                 oNote.dtAlarmDate = New Date(CLng(objDR("AlarmTime")))
                 oNote.Repeat = CInt(objDR("Repeat"))
+                oNote.SetearIconoAlarma(oNote.Alarm = 1)
                 oNote.StartPosition = FormStartPosition.Manual
                 oNote.Top = CInt(objDR("Top"))
                 oNote.Left = CInt(objDR("Left"))
