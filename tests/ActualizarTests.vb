@@ -143,7 +143,7 @@ Public Class ActualizarTests
         Assert.Equal("-version 1.1.0", Iniciado(app))
     End Sub
 
-    <Fact> Public Sub U2_SinServicioFueraDeTmpOConProxyNoCambiaNadaYQuedaEnElLog()
+    <Fact> Public Sub U2_SinServicioFueraDeTmpConProxyDescargaFallidaOZipRotoNoCambiaNadaYQuedaEnElLog()
         Dim app As String = Updater("1.0.0", "1")
         Ejecutar(app)
         Assert.Equal("1.0.0", VersionDe(app))
@@ -161,6 +161,21 @@ Public Class ActualizarTests
         Assert.Equal("1.0.0", VersionDe(app))
         Assert.Contains("fuera del directorio temporal", LogDe(app))
         Assert.Equal("-version 1.0.0", Iniciado(app))
+
+        'Un archivo que el servicio no puede leer: la descarga falla y la version no cambia
+        Directory.CreateDirectory(Path.Combine(Datos, "releases", "1.2.0"))
+        Process.Start("ln", "-s nada """ & Path.Combine(Datos, "releases", "1.2.0", "roto.dll") & """").WaitForExit()
+        app = Updater("1.0.0")
+        Ejecutar(app)
+        Assert.Equal("1.0.0", VersionDe(app))
+        Assert.False(Directory.Exists(Path.Combine(app, "tmp")))
+
+        'Un zip que no se puede extraer: la version no cambia, para reintentar la proxima vez
+        Publicar("releases/1.3.0/update.zip", New Byte() {0})
+        app = Updater("1.0.0")
+        Ejecutar(app)
+        Assert.Equal("1.0.0", VersionDe(app))
+        Assert.Contains("MoverArchivos() 1", LogDe(app))
 
         'El proxy de MemoFix.xml, que rechaza la conexion, se usa para un servicio que no es local
         app = Updater("1.0.0")

@@ -52,12 +52,14 @@ Public Class Form1
         If Not localFile.StartsWith(basePath, System.StringComparison.OrdinalIgnoreCase) OrElse localFile.Length = basePath.Length Then
             Throw New System.IO.IOException("UPDATER: Archivo fuera del directorio temporal en Form1.DownloadFile(): " & localFile)
         End If
+        Dim lresp As System.Net.HttpWebResponse = Nothing
+        Dim fs As System.IO.FileStream = Nothing
         Try
             Dim lreq As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(downloadUrl)
             lreq.Method = "GET"
-            Dim lresp As System.Net.HttpWebResponse = lreq.GetResponse
+            lresp = lreq.GetResponse
             Dim rstr As System.IO.Stream = lresp.GetResponseStream
-            Dim fs As New System.IO.FileStream(localFile, IO.FileMode.Create)
+            fs = New System.IO.FileStream(localFile, IO.FileMode.Create)
             Dim rblen As Integer = 4096
             Dim buffer(rblen) As Byte
             Dim dwSize32 As Integer = rstr.Read(buffer, 0, buffer.Length)
@@ -70,6 +72,12 @@ Public Class Form1
             fs.Close()
         Catch ex As Exception
             WriteLog("UPDATER: Error en Metodo Form1.DownloadFile(): " & System.Environment.NewLine & ex.Message & System.Environment.NewLine & ex.StackTrace, ex.Source)
+            'Sin este archivo la actualizacion queda incompleta: se descarta lo bajado y Actualizar no sigue
+            If Not fs Is Nothing Then fs.Close()
+            System.IO.Directory.Delete(CStr(strTmpPath), True)
+            Throw
+        Finally
+            If Not lresp Is Nothing Then lresp.Close()
         End Try
     End Sub
 
@@ -317,6 +325,8 @@ Public Class Form1
         Catch ex As Exception
             WriteLog("UPDATER: Error en Metodo Form1.MoverArchivos() 1: " & System.Environment.NewLine & ex.Message & System.Environment.NewLine & ex.StackTrace, ex.Source)
             zip = False
+            'La version nueva no se aplico: no se guarda ni se informa, y la proxima vez se reintenta
+            strVersion = ""
         End Try
 
         Try
