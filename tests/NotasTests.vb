@@ -87,8 +87,10 @@ Public Class NotasTests
 
                  Llamar(nota, "CMenuClick", New MenuItem("Seleccionar todo"), Clic())
                  Assert.Equal(nota.txtNote.Text.Length, nota.txtNote.SelectionLength)
+                 nota.txtNote.SelectionFont = New Font(nota.txtNote.Font, FontStyle.Bold)
                  Llamar(nota, "CMenuClick", New MenuItem("Insertar fecha y hora"), Clic())
                  Assert.Contains(Now.ToString(New Globalization.CultureInfo("es-AR").DateTimeFormat.ShortDatePattern), nota.txtNote.Text)
+                 Assert.Contains("\b texto nuevo", nota.txtNote.Rtf)
                  Llamar(nota, "CMenuClick", New MenuItem("Bloquear escritura"), Clic())
                  Assert.True(nota.txtNote.ReadOnly)
                  Assert.Equal("Desbloquear escritura", nota.menuText.MenuItems(9).Text)

@@ -380,6 +380,9 @@ Public Class frmNote
             Dim darkPen3 As New Pen(setColor(BackColor, 60), 2)
             myGraphics.DrawLine(darkPen3, Me.Width - 15, Me.Height - 3, Me.Width - 3, Me.Height - 15)
             myGraphics.DrawLine(darkPen3, Me.Width - 10, Me.Height - 3, Me.Width - 3, Me.Height - 10)
+            darkPen.Dispose()
+            darkPen3.Dispose()
+            myGraphics.Dispose()
         Catch ex As Exception
             WriteLog("Error en Metodo frmNote.frmNote_Paint(): " & Environment.NewLine & ex.Message & Environment.NewLine & ex.StackTrace, ex.Source)
         End Try
@@ -706,6 +709,11 @@ Public Class frmNote
             MakeNoDropCursor(cloneBitmap) ' cursor que será mostrado si se arrastra la nota fuera de una nota
 
             cloneBitmap = CType(MyImage.Clone(), Bitmap)
+            cloneBitmap.Dispose()
+            PenObj.Dispose()
+            MyGraph.Dispose()
+            Aux.Dispose()
+            objBitmap.Dispose()
         Catch ex As Exception
             WriteLog("Error en Metodo frmNote.DrawPictureCursor(): " & Environment.NewLine & ex.Message & Environment.NewLine & ex.StackTrace, ex.Source)
         End Try
@@ -934,7 +942,7 @@ Public Class frmNote
             ' A bare "en" is widened to "en-US". Any other culture name is used as it is.
             Dim frmCulture As CultureInfo = New CultureInfo(IIf(My.Forms.frmMain.strCulture = "en", "en-US", My.Forms.frmMain.strCulture).ToString())
             Dim DateFormat As String = frmCulture.DateTimeFormat.ShortDatePattern & " " & frmCulture.DateTimeFormat.ShortTimePattern
-            txtNote.Text &= Format(DateTime.Now, DateFormat)
+            txtNote.AppendText(Format(DateTime.Now, DateFormat))
             ' Moves the caret to the end, just after the appended date and time.
             txtNote.Select(txtNote.Text.Length, 0)
         ElseIf Msg = RM.GetString("ImprimirNota") Then
