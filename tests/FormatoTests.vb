@@ -12,6 +12,7 @@ Public Class FormatoTests
                  Dim f As RENVENIX.frmMain = NotasTests.ArrancarConNotas()
                  Dim nota As RENVENIX.frmNote = f.notes(1)
                  Dim fmt As RENVENIX.frmFormat = AbrirFormato(f, nota)
+                 Assert.NotEqual(-1, fmt.cmbFont.SelectedIndex)
                  fmt.cmbFont.SelectedIndex = fmt.cmbFont.FindString("DejaVu Sans")
                  nota.txtNote.SelectAll()
                  Llamar(fmt, "btnBold_Click", fmt.btnBold, Clic())
