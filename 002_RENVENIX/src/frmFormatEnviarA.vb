@@ -192,6 +192,7 @@ Public Class frmFormatEnviarA
             Dim strSubject As String = ""
             Dim NotePersisted As Boolean = False
             Dim DeliveryError As Boolean = False
+            Dim oEnviadas As New ArrayList
 
             For Each oDR As DataGridViewRow In dgvBuscador.Rows
                 Try
@@ -207,23 +208,27 @@ Public Class frmFormatEnviarA
                         oNota.Repeat, Convert.ToInt32("0" & frmMain.strCampanaId), oNota.txtNote.Text, frmMain.strCampanaSponsoredMessage)
 
                     frmMain.WriteLog("Se persistio la nota: " & NotePersisted, "frmFormatEnviarA.pbIconoEnviarA_Click()")
+                    If NotePersisted Then oEnviadas.Add(oDR.DataBoundItem) Else DeliveryError = True
 
                 Catch ex As Exception
+                    DeliveryError = True
                     frmMain.WriteLog("No puedo Persistir la nota: " & ex.Message, "frmFormatEnviarA.pbIconoEnviarA_Click()")
                 End Try
             Next
+            ' Served rows leave the grid, so a retry sends only to the rows that failed.
+            For Each oDRV As DataRowView In oEnviadas
+                oDRV.Row.Delete()
+            Next
 
-            ' NotePersisted holds only the last row's result, so that row alone decides which
-            ' message is shown.
-            If NotePersisted Then
+            ' The note is reported as sent only when no row failed.
+            If NotePersisted And Not DeliveryError Then
                 MsgBox(RM.GetString("MsgEnvioExitoso"))
                 Me.Close()
             Else
                 If MsgBox(RM.GetString("MsgEnvioFallo"), MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                     Me.Close()
                 Else
-                    ' Answering Yes re-runs the whole handler for every row, including rows
-                    ' already sent.
+                    ' Answering Yes re-runs the whole handler for the rows still in the grid.
                     pbIconoEnviarA_Click(Nothing, Nothing)
                 End If
 
