@@ -150,15 +150,15 @@ Public Class frmFormatSelDest
 
             ' " 1=1 " is always true, so each filter can be appended with " AND " whether or not
             ' another filter precedes it. Single quotes are doubled for the Select expression:
-            ' O'Neil becomes O''Neil.
+            ' O'Neil becomes O''Neil. [, * and % are bracketed, so LIKE takes them as plain text.
             Dim strQuery As String = " 1=1 "
 
             If txtSCNombre.Text <> "" Then
-                strQuery = strQuery & " AND FirstName LIKE '%" & txtSCNombre.Text.Replace("'", "''") & "%'"
+                strQuery = strQuery & " AND FirstName LIKE '%" & txtSCNombre.Text.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
             End If
 
             If txtSCApellido.Text <> "" Then
-                strQuery = strQuery & " AND LastName LIKE '%" & txtSCApellido.Text.Replace("'", "''") & "%'"
+                strQuery = strQuery & " AND LastName LIKE '%" & txtSCApellido.Text.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
             End If
 
             If oBoContacts.Tables("Contact") IsNot Nothing Then
@@ -280,7 +280,8 @@ Public Class frmFormatSelDest
         Dim idContactoFila As Integer = 0
 
         ' From here to the end of the handler, any runtime error resumes at the next statement.
-        ' Only the id read is checked, so a click on the header row (RowIndex -1) exits here.
+        ' Only the id read and the delete are checked, so a click on the header row (RowIndex -1)
+        ' exits here.
         On Error Resume Next
         idContactoFila = dgvBuscador.Rows(e.RowIndex).Cells("IdContact").Value
         If Err.Number <> 0 Then
@@ -356,7 +357,8 @@ Public Class frmFormatSelDest
                 oContact.IdContact = id_contact
                 oContact.Quitar()
 
-                If ListaEnviarA.IndexOf(idContactoFila) >= 0 Then
+                ' A contact that could not be deleted stays in the send list.
+                If Err.Number = 0 AndAlso ListaEnviarA.IndexOf(idContactoFila) >= 0 Then
                     ListaEnviarA.Remove(idContactoFila)
                     oFormatEnviarA.CargarContactos()
                 End If
