@@ -2,7 +2,8 @@
 ' (Updates.Service, wsActualizar.Service) and the send-note web service (wsSendNote.ServiceSendNote).
 ' It answers their SOAP 1.1 document/literal calls (namespace http://tempuri.org/) from what lies in
 ' its data folder, serves the files it links to under /files/, and appends every SaveHistory and
-' PersistNote call to record.txt in that folder.
+' PersistNote call to record.txt in that folder. It answers under any host name, so it can also
+' stand for a proxy that passes the calls on to the services.
 '   mono ServiceStub.exe <port> <data folder>
 ' Data folder:
 '   releases\<version>\*   a release of the programs (GetLastVersion, GetUpdateFiles)
@@ -21,7 +22,7 @@ Module ServiceStub
         Datos = Path.GetFullPath(args(1))
         Base = "http://localhost:" & args(0) & "/"
         Dim listener As New HttpListener
-        listener.Prefixes.Add(Base)
+        listener.Prefixes.Add("http://*:" & args(0) & "/")
         listener.Start()
         Console.WriteLine("Stand-in listening on " & Base & ", data in " & Datos)
         Do

@@ -38,6 +38,19 @@ Public Class ActualizarTests
                  Llamar(f, "Actualizar")
                  Assert.Single(Registro().Where(Linea("-1")))
                  Assert.Single(Registro().Where(Linea("1")))
+
+                 'Detras del proxy configurado, el aviso de una campana nueva tambien pasa por el
+                 Publicar("campaign/c.akd", Akd())
+                 Publicar("campaign/campaign.txt", Encoding.UTF8.GetBytes("13" & vbLf & "-65536" & vbLf & "Otra"))
+                 f.strProxy = "http://localhost:8642"
+                 Ajustes()("MEMO_Fix_Digital_wsActualizar_Service") = "http://memofix.test:8642/service.asmx"
+                 Try
+                     Llamar(f, "Actualizar")
+                 Finally
+                     Ajustes()("MEMO_Fix_Digital_wsActualizar_Service") = "http://localhost:8642/service.asmx"
+                 End Try
+                 Assert.Equal("13", f.strCampanaId)
+                 Assert.Contains("CampanaId=13", Registro().Last(Linea("1")))
              End Sub)
     End Sub
 

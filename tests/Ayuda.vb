@@ -91,6 +91,8 @@ Public Module Ayuda
             Llamar(f, paso)
         Next
         Poner(f, "bEstaInicializando", False)
+        'Con su ventana creada, como cuando corre tmrUpdate: Actualizar pasa por Me.Invoke
+        Llamar(f, "CreateHandle")
         Return f
     End Function
 

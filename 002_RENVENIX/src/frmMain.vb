@@ -387,6 +387,7 @@ Public Class frmMain
 
     Private Sub Actualizar()
 
+        'Corre en un hilo aparte (tmrUpdate_Tick): lo que toca la UI pasa por Me.Invoke
         If bEstaActualizando Then Exit Sub
         If bEstaGuardando Then Exit Sub
 
@@ -430,7 +431,7 @@ Public Class frmMain
                 If Not strVersion = objWS.GetLastVersion() Then
                     WriteLog("Version " & objWS.GetLastVersion() & " detectada, se procedera a instalar", "Actualizar()")
                     Me.tmrUpdate.Enabled = False
-                    CloseAndUpdate()
+                    Me.Invoke(New MethodInvoker(AddressOf CloseAndUpdate))
                 End If
 
             Catch ex As Exception
@@ -449,7 +450,7 @@ Public Class frmMain
 
                 Try
 
-                    SetUICulture()
+                    Me.Invoke(New MethodInvoker(AddressOf SetUICulture))
 
                     Dim objWS As wsActualizar.Service
                     objWS = New wsActualizar.Service
@@ -601,6 +602,14 @@ Public Class frmMain
                                 Dim objWS As wsActualizar.Service
                                 objWS = New wsActualizar.Service
                                 objWS.Timeout = WebServiceTimeOut
+                                If strProxy <> "" Then
+                                    Dim Proxy As New System.Net.WebProxy(strProxy, True)
+
+                                    If strProxyUsr <> "" Then
+                                        Proxy.Credentials = New System.Net.NetworkCredential(strProxyUsr, strProxyPass, strDominio)
+                                    End If
+                                    objWS.Proxy = Proxy
+                                End If
 
                                 WriteLog("Se Actualiza a campaña: " & euAlbumId, "Actualizar()")
                                 WriteLog(" * Datos de la campaña: " & euAlbumId & Environment.NewLine & _
@@ -643,7 +652,7 @@ Public Class frmMain
                                  ex.Message & Environment.NewLine & _
                                  ex.StackTrace, ex.Source)
                     Finally
-                        cargarImagenes()
+                        Me.Invoke(New MethodInvoker(AddressOf cargarImagenes))
                     End Try
                 End Try
 
@@ -809,7 +818,7 @@ Public Class frmMain
 
         WriteLog("FIN PROCESO", "Actualizar()")
 
-        GuardarTodo()
+        Me.Invoke(New MethodInvoker(AddressOf GuardarTodo))
 
     End Sub
 
@@ -873,6 +882,8 @@ Public Class frmMain
 
     Private Sub DownloadFile2(ByVal localFile As String, ByVal downloadUrl As String)
 
+        Dim myHttpWebResponse As System.Net.HttpWebResponse = Nothing
+        Dim outStream As System.IO.FileStream = Nothing
         Try
 
             'DESCARGA BINARIA DE LOS ARCHIVOS
@@ -881,11 +892,11 @@ Public Class frmMain
             Dim iNumBytes As Integer
             myHttpWebRequest.Method = "GET"
             'make the web request
-            Dim myHttpWebResponse As System.Net.HttpWebResponse = CType(myHttpWebRequest.GetResponse(), System.Net.HttpWebResponse)
+            myHttpWebResponse = CType(myHttpWebRequest.GetResponse(), System.Net.HttpWebResponse)
             'get the response stream
             Dim streamResponse As System.IO.Stream = myHttpWebResponse.GetResponseStream()
 
-            Dim outStream As New System.IO.FileStream(localFile, System.IO.FileMode.Create)
+            outStream = New System.IO.FileStream(localFile, System.IO.FileMode.Create)
             Dim barrBytes(4096) As Byte
             iNumBytes = streamResponse.Read(barrBytes, 0, barrBytes.Length)
 
@@ -904,6 +915,9 @@ Public Class frmMain
         Catch ex As Exception
             WriteLog("Error en download AKD: " & downloadUrl & Environment.NewLine & ex.Message, "DownloadFile2")
             Throw
+        Finally
+            If outStream IsNot Nothing Then outStream.Close()
+            If myHttpWebResponse IsNot Nothing Then myHttpWebResponse.Close()
         End Try
 
     End Sub
@@ -970,8 +984,11 @@ Public Class frmMain
                 binaryFormatter.Binder = New TiposPermitidosBinder
                 ' Retrieve the values from the file.
                 Dim FsImg As New System.IO.FileStream(Application.StartupPath & ImgSel, System.IO.FileMode.Open)
-                arrayImages = CType(binaryFormatter.Deserialize(FsImg), ArrayList)
-                FsImg.Close()
+                Try
+                    arrayImages = CType(binaryFormatter.Deserialize(FsImg), ArrayList)
+                Finally
+                    FsImg.Close()
+                End Try
                 FsImg.Dispose()
                 Dim charImg As Bitmap = CType(arrayImages.Item(0), Bitmap)
                 PictureBox1.Image = charImg
@@ -1451,6 +1468,7 @@ Public Class frmMain
     Private Sub GuardarTodo()
 
         MutexGuardarTodo.WaitOne()
+        Try
 
         If Not bEstaInicializando AndAlso Not bEstaActualizando AndAlso Not bEstaGuardando Then
 
@@ -1735,11 +1753,12 @@ Public Class frmMain
                          ex.StackTrace, ex.Source)
             End Try
 
-            bEstaGuardando = False
-
         End If
 
-        MutexGuardarTodo.ReleaseMutex()
+        Finally
+            bEstaGuardando = False
+            MutexGuardarTodo.ReleaseMutex()
+        End Try
 
     End Sub
 
