@@ -96,10 +96,9 @@ Public Class frmNote
         Try
             Me.PictureBox1.AllowDrop = True
             AddHandler PictureBox1.GiveFeedback, AddressOf SetCursorFeedback
-            ' Reads as (memoIndex <> -1) AndAlso Not memoboards(memoIndex).visible, so the size is
-            ' captured only for a note placed on a memoboard that is not visible. OrElse
-            ' short-circuits, so memoboards is never indexed with -1.
-            If Not (Not (memoIndex <> -1) OrElse Not (Not Me.frmMain.memoboards(memoIndex).visible)) Then
+            ' The size is captured only for a note placed on a memoboard that is not visible.
+            ' AndAlso short-circuits, so memoboards is never indexed with -1.
+            If memoIndex <> -1 AndAlso Not Me.frmMain.memoboards(memoIndex).visible Then
                 Me.WidthOriginal = Width
                 Me.HeightOriginal = Height
             End If
@@ -243,8 +242,6 @@ Public Class frmNote
     End Sub
     Private Sub frmNote_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
         Try
-            Dim xwisth As Integer = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
-            Dim xHeight As Integer = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
             Me.btnOptions.BorderStyle = BorderStyle.None
             Me.btnOnTop.BorderStyle = BorderStyle.None
             Me.btnClose.BorderStyle = BorderStyle.None
@@ -561,7 +558,6 @@ Public Class frmNote
     Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
         Try
             Dim _point As Point
-            Dim dataObj As DataObject
             Me._supressFoco = True
             If IsNothing(Me.MdiParent) Then
                 coor.X = Math.Abs(Me.Left - MousePosition.X)
@@ -576,12 +572,10 @@ Public Class frmNote
             If IsNothing(Me.MdiParent) Then
                 SetCursorPos(Int(Me.Left + (Me.Width / 2)), Int(Me.Top + (Me.Height / 2)))
             Else
-                pt1.X = CType(Int(Me.Left + (Me.Width / 2)), Integer)
-                pt1.Y = CType(Int(Me.Top + (Me.Height / 2)), Integer)
+                pt1.X = Int(Me.Left + (Me.Width / 2))
+                pt1.Y = Int(Me.Top + (Me.Height / 2))
                 SetCursorPos(Me.MdiParent.PointToScreen(pt1).X, Me.MdiParent.PointToScreen(pt1).Y)
             End If
-            Dim TheControl As New Control
-            dataObj = New DataObject()
 
             ' The drag cursors must exist before DoDragDrop, which raises GiveFeedback while it
             ' runs.
@@ -681,10 +675,7 @@ Public Class frmNote
         Try
             Dim PenObj As Drawing.Pen, Aux As PictureBox, objBitmap As Drawing.Bitmap
             Dim MyGraph As Drawing.Graphics
-            Dim NewWidth, NewSane As Integer
             Dim MyImage As Drawing.Image
-            NewWidth = Me.Size.Width
-            NewSane = Me.Size.Height
             Aux = New PictureBox
             Aux.Left = Me.Left
             Aux.Top = Me.Height
@@ -784,10 +775,10 @@ Public Class frmNote
     End Sub
     ''' <summary>
     ''' Renders the cursor and takes pixel (0,0) as the background colour. It then crops to the
-    ''' bounding box of all other pixels. Here iLeft and iWidth end as the min and max X, and
-    ''' iHeight and iTop as the min and max Y. For example, visible pixels in x 0..10 and y 0..18
-    ''' give an 11x19 bitmap. If every pixel matches the background, the width is not positive, the
-    ''' Bitmap constructor throws, and Nothing is returned.
+    ''' bounding box (iLeft, iTop, iRight, iBottom) of all other pixels. For example, visible
+    ''' pixels in x 0..10 and y 0..18 give an 11x19 bitmap. If every pixel matches the
+    ''' background, the width is not positive, the Bitmap constructor throws, and Nothing is
+    ''' returned.
     ''' </summary>
     Private Function GetCursorImage(ByVal baseCursor As Cursor) As Bitmap
         Try
@@ -804,10 +795,10 @@ Public Class frmNote
             ' Finding Top, Left, Bottom, and Right.
             Dim transparent As Color = cursImage.GetPixel(0, 0)
 
-            Dim iHeight = cursImage.Height
-            Dim iWidth = 0
+            Dim iTop = cursImage.Height
+            Dim iRight = 0
             Dim iLeft = cursImage.Width
-            Dim iTop = 0
+            Dim iBottom = 0
 
             For y As Integer = 0 To cursSize.Height - 1
                 For x As Integer = 0 To cursSize.Width - 1
@@ -815,14 +806,14 @@ Public Class frmNote
                         If x < iLeft Then
                             iLeft = x
                         End If
-                        If x > iWidth Then
-                            iWidth = x
+                        If x > iRight Then
+                            iRight = x
                         End If
-                        If y < iHeight Then
-                            iHeight = y
-                        End If
-                        If y > iTop Then
+                        If y < iTop Then
                             iTop = y
+                        End If
+                        If y > iBottom Then
+                            iBottom = y
                         End If
                     End If
                 Next
@@ -831,13 +822,13 @@ Public Class frmNote
             ' Form cursor dimensions.
 
 
-            Dim cursWidth As Integer = iWidth - iLeft + 1
-            Dim cursHeight As Integer = iTop - iHeight + 1
+            Dim cursWidth As Integer = iRight - iLeft + 1
+            Dim cursHeight As Integer = iBottom - iTop + 1
 
             Dim destRect As New Rectangle(0, 0, cursWidth, cursHeight)
             cursBitmap = New Bitmap(cursWidth, cursHeight)
             Dim h As Graphics = Graphics.FromImage(cursBitmap)
-            h.DrawImage(cursImage, destRect, iLeft, iHeight, cursWidth, cursHeight, GraphicsUnit.Pixel)
+            h.DrawImage(cursImage, destRect, iLeft, iTop, cursWidth, cursHeight, GraphicsUnit.Pixel)
             h.Dispose()
             g.Dispose()
             cursImage.Dispose()
@@ -1035,7 +1026,7 @@ Public Class frmNote
         End If
     End Sub
     Private Sub frmNote_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.MouseLeave
-        If (Not CursorDentroNota() And bFormActivado AndAlso bFormActivado) Then
+        If (Not CursorDentroNota() AndAlso bFormActivado) Then
             bFormActivado = False
         End If
     End Sub
@@ -1047,7 +1038,7 @@ Public Class frmNote
         End If
     End Sub
     Private Sub frmNote_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Deactivate
-        If (Not CursorDentroNota() And bFormActivado AndAlso bFormActivado) Then
+        If (Not CursorDentroNota() AndAlso bFormActivado) Then
             bFormActivado = False
         End If
     End Sub
@@ -1112,9 +1103,9 @@ Public Class frmNote
     ''' </summary>
     Private Sub OnBeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
         Try
-            Dim pagesoparator() As Char = New Char() {"\"c}
+            Dim lineSeparator() As Char = New Char() {"\"c}
 
-            lines = txtNote.Text.Split(pagesoparator)
+            lines = txtNote.Text.Split(lineSeparator)
             linesPrinted = 0
 
             Dim i As Integer = 0
@@ -1142,12 +1133,12 @@ Public Class frmNote
             Dim startY As Integer = e.MarginBounds.Top
             Dim myBrush As Brush = New SolidBrush(txtNote.ForeColor)
 
-            Dim pageSettings__1 As Printing.PageSettings = PrintDocument1.DefaultPageSettings
-            Dim borderHeight As Integer = pageSettings__1.PaperSize.Height - pageSettings__1.Margins.Top - pageSettings__1.Margins.Bottom
-            Dim borderWidth As Integer = pageSettings__1.PaperSize.Width - pageSettings__1.Margins.Left - pageSettings__1.Margins.Right
-            Dim marginLeft As Integer = pageSettings__1.Margins.Left
-            Dim marginTop As Integer = pageSettings__1.Margins.Top
-            pageSettings__1 = Nothing
+            Dim pageSettings As Printing.PageSettings = PrintDocument1.DefaultPageSettings
+            Dim borderHeight As Integer = pageSettings.PaperSize.Height - pageSettings.Margins.Top - pageSettings.Margins.Bottom
+            Dim borderWidth As Integer = pageSettings.PaperSize.Width - pageSettings.Margins.Left - pageSettings.Margins.Right
+            Dim marginLeft As Integer = pageSettings.Margins.Left
+            Dim marginTop As Integer = pageSettings.Margins.Top
+            pageSettings = Nothing
             If PrintDocument1.DefaultPageSettings.Landscape Then
                 Dim tmp As Integer = borderHeight
                 borderHeight = borderWidth
