@@ -36,10 +36,10 @@ Public Class frmFormat
         Dim MyFormat As String = "dd/MM/yyyy HH:mm:ss"
 
         If frmMain.strCulture = "en" Then
-            Dim TempDate As New System.Globalization.CultureInfo("en-US")
+            Dim usCulture As New System.Globalization.CultureInfo("en-US")
             ' For "en" the en-US short patterns are used, e.g. M/d/yyyy h:mm tt. This takes effect
             ' because the picker's Format is Custom.
-            MyFormat = TempDate.DateTimeFormat.ShortDatePattern + " " + TempDate.DateTimeFormat.ShortTimePattern
+            MyFormat = usCulture.DateTimeFormat.ShortDatePattern + " " + usCulture.DateTimeFormat.ShortTimePattern
         End If
 
         Me.dtpDate.CustomFormat = MyFormat

@@ -8,7 +8,7 @@ Public Class frmFormatEnviarA
     Private RM As System.Resources.ResourceManager
     Public strCulture As String = "en"
     'Objects for moving the form
-    Private MouseCurrrnetPos As Point
+    Private MouseCurrentPos As Point
     Private MouseNewPos As Point
     Private formPos As Point
     'Needed for setting the bool value of theMouseDown with MouseUp and MouseMove events
@@ -43,10 +43,10 @@ Public Class frmFormatEnviarA
         CalcularHoraMinEnvio()
         Dim sDateFormat As String = "dd/MM/yyyy HH:mm:ss"
         If frmMain.strCulture = "en" Then
-            Dim usDate As New System.Globalization.CultureInfo("en-US")
+            Dim usCulture As New System.Globalization.CultureInfo("en-US")
             ' English uses en-US short date and short time patterns in place of the fixed
             ' day-first 24-hour format.
-            sDateFormat = usDate.DateTimeFormat.ShortDatePattern & " " & usDate.DateTimeFormat.ShortTimePattern
+            sDateFormat = usCulture.DateTimeFormat.ShortDatePattern & " " & usCulture.DateTimeFormat.ShortTimePattern
         End If
         dtpSendDate.CustomFormat = sDateFormat
         dtpSendDate.Value = oDateMin
@@ -261,11 +261,11 @@ Public Class frmFormatEnviarA
     End Sub
 
     Private Sub dgvBuscador_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvBuscador.CellContentClick
-        Dim strCod As Integer = 0
+        Dim idContactoFila As Integer = 0
         ' A click on the header row gives RowIndex -1. The error that raises leaves Err.Number
         ' nonzero, so the click is ignored.
         On Error Resume Next
-        strCod = Convert.ToInt32(dgvBuscador.Rows(e.RowIndex).Cells("IdContact").Value)
+        idContactoFila = Convert.ToInt32(dgvBuscador.Rows(e.RowIndex).Cells("IdContact").Value)
         If Err.Number = 0 Then
 
             ' Index 5 is colBorrar by its position in the designer's AddRange. User column
@@ -274,7 +274,7 @@ Public Class frmFormatEnviarA
                 If MsgBox(RM.GetString("MsgQuitarRegistro"), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     ' ArrayList.Remove compares with Equals against a boxed Integer, so ids must
                     ' be stored in the list as Integer for the removal to match.
-                    oListaEnviarMailA.Remove(strCod)
+                    oListaEnviarMailA.Remove(idContactoFila)
                     CargarContactos()
                 End If
 
@@ -332,11 +332,11 @@ Public Class frmFormatEnviarA
             MouseNewPos = MousePosition
             ' New location = form position at the last move plus the mouse delta since then. Both
             ' are updated below, so each move adds only its own delta.
-            mP.X = MouseNewPos.X - MouseCurrrnetPos.X + formPos.X
-            mP.Y = MouseNewPos.Y - MouseCurrrnetPos.Y + formPos.Y
+            mP.X = MouseNewPos.X - MouseCurrentPos.X + formPos.X
+            mP.Y = MouseNewPos.Y - MouseCurrentPos.Y + formPos.Y
             Me.Location = mP
             formPos = mP
-            MouseCurrrnetPos = MouseNewPos
+            MouseCurrentPos = MouseNewPos
         End If
     End Sub
 
@@ -350,7 +350,7 @@ Public Class frmFormatEnviarA
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
             theMouseDown = True
-            MouseCurrrnetPos = MousePosition
+            MouseCurrentPos = MousePosition
             formPos = Me.Location
         End If
     End Sub

@@ -19,7 +19,7 @@ Public Class frmFormatSelDest
     
 
     'Capturar el movimiento de los forms
-    Dim MouseCurrrnetPos As Point
+    Dim MouseCurrentPos As Point
     Dim MouseNewPos As Point
     Dim formPos As Point
     Dim theMouseDown As Boolean = False
@@ -339,8 +339,6 @@ Public Class frmFormatSelDest
             txtICNombre.Text = _oContact.FirstName
             txtICApellido.Text = _oContact.LastName
             txtICMail.Text = _oContact.Mail
-            Dim strCellCountryCode As String = Nothing
-            strCellCountryCode = _oContact.CellCountryCode
             ddlICPais.SelectedValue = _oContact.CellCountryCode
             txtICCelular.Text = _oContact.CellPhone
 
@@ -477,11 +475,11 @@ Public Class frmFormatSelDest
             ' The form moves by the cursor's screen offset since the last event. Example: the
             ' cursor moves from (100,100) to (110,105) with the form at (300,200), so the form
             ' goes to (310,205).
-            pnt.X = CInt((MouseNewPos.X - MouseCurrrnetPos.X) + formPos.X)
-            pnt.Y = CInt((MouseNewPos.Y - MouseCurrrnetPos.Y) + formPos.Y)
+            pnt.X = (MouseNewPos.X - MouseCurrentPos.X) + formPos.X
+            pnt.Y = (MouseNewPos.Y - MouseCurrentPos.Y) + formPos.Y
             Me.Location = pnt
             formPos = pnt
-            MouseCurrrnetPos = MouseNewPos
+            MouseCurrentPos = MouseNewPos
         End If
 
     End Sub
@@ -498,7 +496,7 @@ Public Class frmFormatSelDest
             theMouseDown = True
             ' Screen coordinates are used so the form moving under the cursor does not distort the
             ' next offset.
-            MouseCurrrnetPos = System.Windows.Forms.Control.MousePosition
+            MouseCurrentPos = System.Windows.Forms.Control.MousePosition
             formPos = Me.Location
         End If
 
