@@ -1196,7 +1196,7 @@ Public Class frmMain
             Dim r As Rectangle
             Dim x, y As Long
 
-            Dim lastPasado As Color = bmp1.GetPixel(1, 1)
+            Dim bgColor As Color = bmp1.GetPixel(1, 1)
 
             'Recorremos todos los pixeles del bitmap
             Dim w As Long = bmp1.Width - 1
@@ -1207,7 +1207,7 @@ Public Class frmMain
                 For y = 0 To h
 
                     'Si el pixel analizado es distinto al color de fondo, lo agregamos a la region
-                    If Not bmp1.GetPixel(x, y).Equals(lastPasado) Then
+                    If Not bmp1.GetPixel(x, y).Equals(bgColor) Then
 
                         r = New Rectangle(x, y, 1, 1)
                         gp.AddRectangle(r)
