@@ -108,31 +108,30 @@ Public Class frmFormat
         Dim fam As FontFamily = FontFamily.Families(Me.cmbFont.SelectedIndex)
         ' Xor flips only the bold bit and keeps the rest, e.g. Bold Or Italic Xor Bold gives
         ' Italic.
-        Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), (If(Me.frmNote.txtNote.SelectionFont, Me.frmNote.txtNote.Font).Style Xor FontStyle.Bold))
+        Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), (EstiloSeleccion() Xor FontStyle.Bold))
     End Sub
 
     Private Sub btnItalic_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnItalic.Click
         Me.btnItalic.Checked = Not Me.btnItalic.Checked
         Dim fam As FontFamily = FontFamily.Families(Me.cmbFont.SelectedIndex)
-        Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), (If(Me.frmNote.txtNote.SelectionFont, Me.frmNote.txtNote.Font).Style Xor FontStyle.Italic))
+        Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), (EstiloSeleccion() Xor FontStyle.Italic))
     End Sub
 
     Private Sub btnUnderline_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUnderline.Click
         Me.btnUnderline.Checked = Not Me.btnUnderline.Checked
         Dim fam As FontFamily = FontFamily.Families(Me.cmbFont.SelectedIndex)
-        Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), (If(Me.frmNote.txtNote.SelectionFont, Me.frmNote.txtNote.Font).Style Xor FontStyle.Underline))
+        Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), (EstiloSeleccion() Xor FontStyle.Underline))
 
     End Sub
 
     ''' <summary>
-    ''' Keeps the selection's current style, or the box's style when the selection mixes fonts
-    ''' (SelectionFont is then Nothing). If building the font fails, nothing is applied. Focus
+    ''' Keeps the selection's current style. If building the font fails, nothing is applied. Focus
     ''' goes back to the note's text box either way so typing continues there.
     ''' </summary>
     Private Sub cmbFont_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFont.SelectedIndexChanged
         Try
             Dim fam As FontFamily = FontFamily.Families(Me.cmbFont.SelectedIndex)
-            Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), If(Me.frmNote.txtNote.SelectionFont, Me.frmNote.txtNote.Font).Style)
+            Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), EstiloSeleccion())
         Catch ex As Exception
             Me.frmNote.Focus()
             Me.frmNote.txtNote.Focus()
@@ -143,10 +142,18 @@ Public Class frmFormat
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The selection's style, or the box's style when the selection mixes fonts (SelectionFont is
+    ''' then Nothing).
+    ''' </summary>
+    Private Function EstiloSeleccion() As FontStyle
+        Return If(Me.frmNote.txtNote.SelectionFont, Me.frmNote.txtNote.Font).Style
+    End Function
+
     Private Sub cmbFontSize_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFontSize.SelectedIndexChanged
         Try
             Dim fam As FontFamily = FontFamily.Families(Me.cmbFont.SelectedIndex)
-            Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), If(Me.frmNote.txtNote.SelectionFont, Me.frmNote.txtNote.Font).Style)
+            Me.frmNote.txtNote.SelectionFont = New Font(fam.Name, Convert.ToSingle(Me.cmbFontSize.Text), EstiloSeleccion())
         Catch ex As Exception
             Me.frmNote.Focus()
             Me.frmNote.txtNote.Focus()

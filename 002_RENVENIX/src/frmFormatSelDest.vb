@@ -149,16 +149,15 @@ Public Class frmFormatSelDest
             oDsContactosTemp.Tables.Add(New DataTable("Contact"))
 
             ' " 1=1 " is always true, so each filter can be appended with " AND " whether or not
-            ' another filter precedes it. Single quotes are doubled for the Select expression:
-            ' O'Neil becomes O''Neil. [, * and % are bracketed, so LIKE takes them as plain text.
+            ' another filter precedes it.
             Dim strQuery As String = " 1=1 "
 
             If txtSCNombre.Text <> "" Then
-                strQuery = strQuery & " AND FirstName LIKE '%" & txtSCNombre.Text.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
+                strQuery = strQuery & " AND FirstName LIKE '%" & TextoLike(txtSCNombre.Text) & "%'"
             End If
 
             If txtSCApellido.Text <> "" Then
-                strQuery = strQuery & " AND LastName LIKE '%" & txtSCApellido.Text.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
+                strQuery = strQuery & " AND LastName LIKE '%" & TextoLike(txtSCApellido.Text) & "%'"
             End If
 
             If oBoContacts.Tables("Contact") IsNot Nothing Then
@@ -204,6 +203,14 @@ Public Class frmFormatSelDest
         System.Windows.Forms.Cursor.Current = Cursors.Default
 
     End Sub
+
+    ''' <summary>
+    ''' Single quotes are doubled for the Select expression: O'Neil becomes O''Neil. [, * and % are
+    ''' bracketed, so LIKE takes them as plain text.
+    ''' </summary>
+    Private Function TextoLike(ByVal Texto As String) As String
+        Return Texto.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]")
+    End Function
 
     Private Sub Busqueda_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSCNombre.KeyPress, txtSCApellido.KeyPress
         If e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Enter) Then
